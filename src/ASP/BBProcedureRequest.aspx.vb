@@ -6,6 +6,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
 Partial Public Class bloodbank_bbprocedurerequest_aspx
     Inherits Global.BloodBank_BBProcedureRequest
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object
@@ -1155,7 +1156,7 @@ Partial Public Class bloodbank_bbprocedurerequest_aspx
         ' dropdown's partial postbacks.
         ctrl.ContentTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControl__control6))
         ctrl.ID = "UpdatePanel2"
-        CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 100%; height: 100%; box-sizing: border-box;")
+        If TypeOf ctrl Is IAttributeAccessor Then CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 100%; height: 100%; box-sizing: border-box;")
         Return ctrl
     End Function
 
