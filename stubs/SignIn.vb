@@ -20,7 +20,7 @@ Public Class SignIn
             Return
         End If
         context.Response.ContentType = "text/html"
-        context.Response.Write("<!DOCTYPE html><html><head><title>Sign in</title></head><body><h3>Sign in (stand-in)</h3>" &
+        context.Response.Write("<!DOCTYPE html><html><head><title>Sign in</title><link rel=""icon"" href=""data:,"" /></head><body><h3>Sign in (stand-in)</h3>" &
             "<form method=""post"" action=""/SignIn.aspx?ReturnUrl=" & HttpUtility.UrlEncode(back) & """>" &
             "<p>User code <input name=""UserCode"" value=""U1""></p><p>Hospital code <input name=""HoCode"" value=""H1""></p>" &
             "<p>Outlet code <input name=""OutletCode"" value=""OU1""></p><p><input type=""submit"" id=""SignIn"" value=""Sign in""></p></form></body></html>")

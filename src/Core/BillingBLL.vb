@@ -6,5 +6,10 @@ Namespace Cylaza.Sysatro.CAS.Core
                 "FROM package_item i JOIN package k ON k.pk_code = i.pk_code JOIN proc_master p ON p.pr_code = i.pr_code " &
                 "WHERE k.ho_code = @p0 AND i.pk_code = @p1 ORDER BY i.item_order", HoCode, PkCode)
         End Function
+
+        ''' <summary>The hospital's packages whose name holds the text, for the package look-up.</summary>
+        Public Function GetPackagesByName(ByVal HoCode As String, ByVal Name As String) As DataTable
+            Return DataAccess.GetTable("SELECT pk_code AS ""Code"", pkc_desc AS ""Name"" FROM package WHERE ho_code = @p0 AND pkc_desc ILIKE '%' || @p1 || '%' ORDER BY pkc_desc LIMIT 20", HoCode, Name)
+        End Function
     End Class
 End Namespace

@@ -12,6 +12,12 @@ Namespace Cylaza.Sysatro.CAS.Core
                 "WHERE po.pr_code = @p0 AND o.ho_code = @p1", ProcCode, HoCode)
         End Function
 
+        ''' <summary>The procedures offered at the outlet whose name holds the text, for the procedure look-up.</summary>
+        Public Function GetProceduresByName(ByVal Name As String, ByVal OuCode As String) As DataTable
+            Return DataAccess.GetTable("SELECT p.pr_code AS ""Code"", p.prc_desc AS ""Name"" FROM proc_master p JOIN procedure_outlet po ON po.pr_code = p.pr_code " &
+                "WHERE po.ou_code = @p1 AND p.prc_desc ILIKE '%' || @p0 || '%' ORDER BY p.prc_desc LIMIT 20", Name, OuCode)
+        End Function
+
         ''' <summary>The patient's requests of the module, newest first.</summary>
         Public Function GetMasterDataByPatientNo(ByVal PtNo As String, ByVal ModuleCode As String, ByVal HoCode As String) As DataTable
             Return DataAccess.GetTable("SELECT row_number() OVER (ORDER BY r.prc_date DESC, r.prc_reqno DESC) AS ""Slno"", r.prc_reqno AS ""ReqNo"", " &

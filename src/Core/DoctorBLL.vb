@@ -6,5 +6,10 @@ Namespace Cylaza.Sysatro.CAS.Core
             If WhereClause <> "" Then sql &= " WHERE " & WhereClause
             Return DataAccess.GetTable(sql)
         End Function
+
+        ''' <summary>The doctors whose name holds the text, for the doctor look-up.</summary>
+        Public Function GetDoctorsByName(ByVal Name As String) As DataTable
+            Return DataAccess.GetTable("SELECT do_code AS ""Code"", doc_name AS ""Name"" FROM doctor WHERE doc_name ILIKE '%' || @p0 || '%' ORDER BY doc_name LIMIT 20", Name)
+        End Function
     End Class
 End Namespace
