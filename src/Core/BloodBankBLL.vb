@@ -45,7 +45,7 @@ Namespace Cylaza.Sysatro.CAS.Core
             Dim gen As New GenFunction
             Using con As NpgsqlConnection = DataAccess.Connect(), tran As NpgsqlTransaction = con.BeginTransaction()
                 Try
-                    Dim reqNo As String = Trim(dto.ProcedureNo)
+                    Dim reqNo As String = dto.ProcedureNo.Trim()
                     If reqNo = "" Then
                         reqNo = DataAccess.Command(con, "SELECT 'PR' || lpad(nextval('proc_request_no')::text, 6, '0')").ExecuteScalar()
                         DataAccess.Command(con, "INSERT INTO proc_request (prc_reqno, pt_no, ou_code, do_code, user_code, ho_code, module, pk_code) " &
