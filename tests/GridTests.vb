@@ -9,9 +9,10 @@ Public Class GridTests
                   "txtFootFuturedate", If(onDate, OpenTests.Today))
     End Sub
 
-    Private Shared Function NewPage() As PageClient
+    ''' <summary>The page opened, signed in, for the patient given or a new one.</summary>
+    Public Shared Function NewPage(Optional ptNo As String = Nothing, Optional query As String = "&Module=BB") As PageClient
         Dim page As New PageClient()
-        page.Open("Pt_No=" & Db.NewPatient() & "&Module=BB")
+        page.Open("Pt_No=" & If(ptNo, Db.NewPatient()) & query)
         Return page
     End Function
 

@@ -2,8 +2,7 @@
 Public Class RequestTests
     ''' <summary>Opens the page for the patient, views the earlier requests and opens the one given.</summary>
     Public Shared Function OpenStored(ptNo As String, reqNo As String) As PageClient
-        Dim page As New PageClient()
-        page.Open("Pt_No=" & ptNo & "&Module=BB")
+        Dim page = GridTests.NewPage(ptNo)
         page.Post("btnView")
         page.Post(Regex.Match(page.Html, reqNo & "[\s\S]*?name=""([^""]+imgView)""").Groups(1).Value)
         Return page
@@ -19,8 +18,7 @@ Public Class RequestTests
     <Fact>
     Public Sub SaveRefusesWithoutDoctorOutletOrProcedures()
         Dim ptNo As String = Db.NewPatient()
-        Dim page As New PageClient()
-        page.Open("Pt_No=" & ptNo & "&Module=BB")
+        Dim page = GridTests.NewPage(ptNo)
         GridTests.AddRow(page, "P1", "2")
         page.Post("btSave")
         Assert.Contains("ShowError('Warning','Please select a doctor');", page.Html)
@@ -35,8 +33,7 @@ Public Class RequestTests
     <Fact>
     Public Sub SaveStoresANewRequestWithItsItemsAndStartsAfresh()
         Dim ptNo As String = Db.NewPatient()
-        Dim page As New PageClient()
-        page.Open("Pt_No=" & ptNo & "&Module=BB")
+        Dim page = GridTests.NewPage(ptNo)
         GridTests.AddRow(page, "P1", "2")
         GridTests.AddRow(page, "P2", "1")
         page.Post("btSave", "txtDocName", "Dr. Anna Mathew", "HidDocCode", "D1")
@@ -81,8 +78,7 @@ Public Class RequestTests
         Dim ptNo As String = Db.NewPatient()
         Dim open As String = Db.NewRequest(ptNo, "N", Nothing, "P1", "1", "N")
         Dim cancelled As String = Db.NewRequest(ptNo, "Y", Nothing, "P2", "1", "N")
-        Dim page As New PageClient()
-        page.Open("Pt_No=" & ptNo & "&Module=BB")
+        Dim page = GridTests.NewPage(ptNo)
         page.Post("btnView")
         Assert.Equal(2, page.Names("imgView").Count)
         Assert.Matches(open & "\s+</td>\s+<td[^>]*>\s+Blood Bank[\s\S]*?Dr. Ravi Kumar[\s\S]*?" & OpenTests.Today & "[\s\S]*?src=""../Img/Edit.png""", page.Html)
@@ -134,8 +130,7 @@ Public Class RequestTests
     <Fact>
     Public Sub PickingAPackageFillsTheGridAndSavesAPackageRequest()
         Dim ptNo As String = Db.NewPatient()
-        Dim page As New PageClient()
-        page.Open("Pt_No=" & ptNo & "&Module=BB")
+        Dim page = GridTests.NewPage(ptNo)
         page.Post("btSearchByPack", "hidPackage", "PK1", "txtPackage", "Transfusion Package")
         Assert.Equal({"P1", "P2"}, page.Values("hidProcedureCode"))
         Assert.Equal({"1", "2"}, page.Values("hidPickupQty"))
