@@ -1,4 +1,3 @@
-
 ''' <summary>
 ''' The page's look-ups, at ~/BloodBank/Lookup.ashx: Type=Doctor, Type=Procedure (offered at Outlet) or
 ''' Type=Package (of the session's hospital), each answering the entries whose name holds term as JSON

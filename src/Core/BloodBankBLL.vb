@@ -1,4 +1,3 @@
-
 Namespace Cylaza.Sysatro.CAS.Core
     Public Class BloodBankBLL
         ''' <summary>The billing outlets of the hospital.</summary>
