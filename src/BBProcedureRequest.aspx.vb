@@ -82,7 +82,7 @@ Partial Class BloodBank_BBProcedureRequest
                     If PtGender <> "" Then PtGender = PtGender & " "
                     PtGender = PtGender & dtpatient.Rows(0).Item("PTN_DAYAGE") & "D"
                 End If
-                divLbl_PatientName.InnerHtml = strPtName
+                divLbl_PatientName.InnerText = strPtName
                 divLbl_age.InnerHtml = "   <span>" & PtGender & "</span>"
 
 
@@ -93,6 +93,7 @@ Partial Class BloodBank_BBProcedureRequest
         Catch ex As Exception
             Dim geb As New GenFunction
             geb.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            geb.RunScript(Me, "ShowError('Error','Something wrong happens');", False)
         End Try
 
     End Sub
@@ -261,7 +262,7 @@ Partial Class BloodBank_BBProcedureRequest
                 drnew = dtData.NewRow
                 SlNo = SlNo + 1
                 drnew.Item("Slno") = SlNo
-                If dtData.Select("ProcedureCode='" & DirectCast(Repeat.Items(cou).FindControl("hidProcedure"), HtmlInputHidden).Value & "' And FutureDate = '" & DirectCast(Repeat.Items(cou).FindControl("hidFuturedate"), HtmlInputHidden).Value & "'").Count = 0 Then
+                If dtData.Select("ProcedureCode='" & DirectCast(Repeat.Items(cou).FindControl("hidProcedureCode"), HtmlInputHidden).Value & "' And FutureDate = '" & DirectCast(Repeat.Items(cou).FindControl("hidFuturedate"), HtmlInputHidden).Value & "'").Count = 0 Then
                     drnew.Item("Procedure") = DirectCast(Repeat.Items(cou).FindControl("hidProcedure"), HtmlInputHidden).Value
                     drnew.Item("ProcedureCode") = DirectCast(Repeat.Items(cou).FindControl("hidProcedureCode"), HtmlInputHidden).Value
                     drnew.Item("ProcedureCodeOld") = hidProcedureCodeOldFOOTER.Value
@@ -299,7 +300,7 @@ Partial Class BloodBank_BBProcedureRequest
                 For i As Integer = 0 To RptProcedReq.Items.Count - 1
                     dtoIP = New ProcedureRequestDto
                     dtoIP.ProcCode = DirectCast(.Items(i).FindControl("hidProcedureCode"), HtmlInputHidden).Value
-                    dtoIP.ProcCodeOld = hidProcedureCodeOldFOOTER.Value
+                    dtoIP.ProcCodeOld = IIf(DirectCast(.Items(i).FindControl("hidEdited"), HtmlInputHidden).Value = 1, hidProcedureCodeOldFOOTER.Value, dtoIP.ProcCode)
 
                     dtoIP.Qty = DirectCast(.Items(i).FindControl("hidPickupQty"), HtmlInputHidden).Value
                     Dim dateval As Date

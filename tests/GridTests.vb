@@ -1,6 +1,6 @@
 ''' <summary>The procedure grid, the look-ups and CheckProOutLet (jobs 3 to 7, 13 and 14).</summary>
 Public Class GridTests
-    Private Shared ReadOnly Names As New Dictionary(Of String, String) From {{"P1", "Blood Grouping"}, {"P2", "Cross Matching"}, {"P3", "Platelet Transfusion"}}
+    Private Shared ReadOnly Names As New Dictionary(Of String, String) From {{"P1", "Blood Grouping"}, {"P2", "Cross Matching"}, {"P3", "Platelet Transfusion"}, {"P5", "Indirect Coombs' Test"}}
 
     ''' <summary>Fills the entry row as the look-up does and posts AddRow.</summary>
     Public Shared Sub AddRow(page As PageClient, code As String, qty As String, Optional onDate As String = Nothing)

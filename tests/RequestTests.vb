@@ -36,6 +36,7 @@ Public Class RequestTests
         Dim page = GridTests.NewPage(ptNo)
         GridTests.AddRow(page, "P1", "2")
         GridTests.AddRow(page, "P2", "1")
+        GridTests.AddRow(page, "P5", "1")
         page.Post("btSave", "txtDocName", "Dr. Anna Mathew", "HidDocCode", "D1")
         Assert.Contains("ShowSuccess();", page.Html)
         Assert.Empty(page.Values("hidProcedureCode"))
@@ -43,7 +44,7 @@ Public Class RequestTests
         Dim header = Db.Rows("SELECT prc_reqno, ou_code, do_code, user_code, ho_code, module, pk_code FROM proc_request WHERE pt_no = @p0", ptNo).Single()
         Assert.Equal({"OU1", "D1", "U1", "H1", "BB"}, header.Skip(1).Take(5).Cast(Of String)())
         Assert.Equal(DBNull.Value, header(6))
-        Assert.Equal({"P1 2 " & OpenTests.Today, "P2 1 " & OpenTests.Today}, Items(header(0)))
+        Assert.Equal({"P1 2 " & OpenTests.Today, "P2 1 " & OpenTests.Today, "P5 1 " & OpenTests.Today}, Items(header(0)))
     End Sub
 
     <Fact>
