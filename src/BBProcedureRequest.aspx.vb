@@ -91,9 +91,9 @@ Partial Class BloodBank_BBProcedureRequest
             HidDocCode.Value = DocCode.ToString
             txtDocName.Value = DocName.ToString
         Catch ex As Exception
-            Dim geb As New GenFunction
-            geb.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
-            geb.RunScript(Me, "ShowError('Error','Something wrong happens');", False)
+            Dim gen As New GenFunction
+            gen.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            gen.RunScript(Me, "ShowError('Error','Something wrong happens');", False)
         End Try
 
     End Sub
@@ -425,8 +425,8 @@ Partial Class BloodBank_BBProcedureRequest
 
     Public Sub LoadCommonProc()
         Try
-            Dim bzrepbll As New IPProcRequestBLL
-            _DtCommnProc = bzrepbll.GetCommonProcPackage()
+            Dim bll As New IPProcRequestBLL
+            _DtCommnProc = bll.GetCommonProcPackage()
             DdlCommnProc.DataSource = _DtCommnProc
             DdlCommnProc.DataTextField = "COC_DESC"
             DdlCommnProc.DataValueField = "CO_CODE"
