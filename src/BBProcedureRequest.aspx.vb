@@ -27,7 +27,6 @@ Partial Class BloodBank_BBProcedureRequest
     Public Shared Function CheckProOutLet(ByVal ProCode As String, ByVal SelOuCode As String) As String
         Dim bl As New BloodBankBLL
         Dim OutLet As String
-        Dim sb As New StringBuilder
         OutLet = ""
         Try
             Dim dtProOutLet As DataTable = bl.GetProOutLet(ProCode, Trim(System.Web.HttpContext.Current.Session("HoCode")))
@@ -54,16 +53,9 @@ Partial Class BloodBank_BBProcedureRequest
 
         Dim PtGender As String = ""
         Dim patientbll As New PatientBLL
-        Dim genFunctionBll As New GenFunction
         Dim dtpatient As New DataTable()
-        Dim dtinpatient As New DataTable()
-        Dim ippbll As New InPatientBLL()
         Dim pno As String = Request.Item("Pt_No")
-        Dim ipno As String = Request.Item("IpNo")
         Dim strPtName As String
-        Dim AdmitDt As String = Request.Item("AdmitDate")
-        Dim DocCod As String = Request.Item("DoCode")
-        Dim bzrepbll As New IPProcRequestBLL
         Try
             If pno.Length > 0 Then
                 dtpatient = patientbll.GetPatientById(pno, "", "", "", "")
@@ -131,7 +123,6 @@ Partial Class BloodBank_BBProcedureRequest
     End Function
     Private Sub FillRepeater(Optional ByVal ReqNo As String = "")
         Try
-            Dim IPProcRequestBll As New IPProcRequestBLL
             Dim BloodBankBLL As New BloodBankBLL
             Dim dtData As New DataTable
             dtData.Columns.Add("Slno")                  '0
@@ -209,7 +200,6 @@ Partial Class BloodBank_BBProcedureRequest
 
     Private Sub SaveProcedure()
         Dim dto As New ProcedureRequestDto
-        Dim ipProcReqbll As New IPProcRequestBLL
         Dim bl As New BloodBankBLL
         Dim _Gen As New GenFunction
         Dim EditCount As New ArrayList()
@@ -558,7 +548,6 @@ Partial Class BloodBank_BBProcedureRequest
                     Repeat = Nothing
                     Dim cntlFooter As Control = RptProcedReq.Controls(RptProcedReq.Controls.Count - 1).Controls(0)
                     If Not dtData.Select("ItemSlno='" & DirectCast(cntlFooter.FindControl("hidFootItemSlno"), HtmlInputHidden).Value & "'").Count = 0 And hdnMode.Value = "E" Then
-                        Dim strf As String = "ProcedureCode='" & DirectCast(cntlFooter.FindControl("hidFootprocedureCode"), HtmlInputHidden).Value & "' And FutureDate = '" & DirectCast(cntlFooter.FindControl("txtFootFuturedate"), HtmlInputText).Value & "' And ItemSlno<>'" & DirectCast(cntlFooter.FindControl("hidFootItemSlno"), HtmlInputHidden).Value & "'"
                         If dtData.Select("ProcedureCode='" & DirectCast(cntlFooter.FindControl("hidFootprocedureCode"), HtmlInputHidden).Value & "' And FutureDate = '" & DirectCast(cntlFooter.FindControl("txtFootFuturedate"), HtmlInputText).Value & "' And ItemSlno<>'" & DirectCast(cntlFooter.FindControl("hidFootItemSlno"), HtmlInputHidden).Value & "'").Count > 0 Then
                             _Gen.RunScript(Me, "ShowError('Warning','Procedure already added');", False)
                             DirectCast(cntlFooter.FindControl("TxtProcedurelist"), HtmlInputText).Focus()
@@ -652,8 +641,6 @@ Partial Class BloodBank_BBProcedureRequest
                             drnew.Item("FutureDate") = DirectCast(Repeat.Items(i).FindControl("hidFuturedate"), HtmlInputHidden).Value
                             drnew.Item("Saved") = DirectCast(Repeat.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
                             drnew.Item("Edited") = DirectCast(Repeat.Items(i).FindControl("hidEdited"), HtmlInputHidden).Value
-                            Dim SLNo1 As String = DirectCast(Repeat.Items(i).FindControl("hidItemSlno"), HtmlInputHidden).Value
-                            Dim SavedVal As String = DirectCast(Repeat.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
                             If hidPackage.Value <> "" Then
                                 drnew.Item("Removed") = 1
                             Else
@@ -714,7 +701,6 @@ Partial Class BloodBank_BBProcedureRequest
         If e.Item.ItemType = ListItemType.Footer Then
             Try
                 Dim bl As New InPatientBLL
-                Dim ddl As New DropDownList
                 _DtCont = bl.GetContainers()
                 Dim dtddl As New DataTable
                 dtddl.Columns.Add("PPC_CONTAINER")
