@@ -80,8 +80,8 @@ Partial Class BloodBank_BBProcedureRequest
 
             End If
 
-            HidDocCode.Value = DocCode.ToString
-            txtDocName.Value = DocName.ToString
+            HidDocCode.Value = DocCode
+            txtDocName.Value = DocName
         Catch ex As Exception
             Dim gen As New GenFunction
             gen.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
@@ -185,7 +185,7 @@ Partial Class BloodBank_BBProcedureRequest
             dtDataproreq.Columns.Add("DoctorCode")            '5
             dtDataproreq.Columns.Add("ProcedureDate")         '6
 
-            dtDataproreq = BloodBankBLL.GetMasterDataByPatientNo(Request.Item("Pt_No"), Request.Item("Module").ToString().Trim, "")
+            dtDataproreq = BloodBankBLL.GetMasterDataByPatientNo(Request.Item("Pt_No"), Request.Item("Module").Trim, "")
             RptItemDetails.DataSource = dtDataproreq
             RptItemDetails.DataBind()
 
@@ -280,7 +280,7 @@ Partial Class BloodBank_BBProcedureRequest
             dto.OuCode = DdlOutLets.SelectedItem.Value
             dto.UserCode = Session("UserCode").ToString()
             dto.MultiHospitalCode = Session("HoCode").ToString()
-            dto.ModuleCode = Request.Item("Module").ToString().Trim
+            dto.ModuleCode = Request.Item("Module").Trim
 
 
             Dim ListPro As New List(Of ProcedureRequestDto)
